@@ -1,4 +1,4 @@
-Module mdlFilesystem
+Public Module mdlFilesystem
 
     Public Enum DiskUnits
         Bytes
