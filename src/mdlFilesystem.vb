@@ -33,6 +33,8 @@ Public Module mdlFilesystem
         Dim e() As String = Split(Path, PathSeparator)
         ' Path must contain at least one separator, otherwise e(1) is out of range. "C:\a\b\c.txt"
         ' becomes "C:\a\...\c.txt".
+        ' A path with one separator, such as "C:\c.txt", is returned as it is.
+        If e.Length = 2 Then Return Path
         Dim x As String = e(0) & PathSeparator & e(1) & "\...\" & e(e.Length - 1)
         Return x
     End Function

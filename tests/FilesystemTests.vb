@@ -10,6 +10,7 @@ Public Class FilesystemTests
     <Fact>
     Public Sub SquishPathKeepsFirstTwoPartsAndLast()
         Assert.Equal("C:\a\...\d.txt", CStr(SquishPath("C:\a\b\c\d.txt")))
+        Assert.Equal("C:\d.txt", CStr(SquishPath("C:\d.txt")))
     End Sub
 
     <Fact>
