@@ -35,8 +35,7 @@ Public Module mdlFilesystem
         ' becomes "C:\a\...\c.txt".
         ' A path with one separator, such as "C:\c.txt", is returned as it is.
         If e.Length = 2 Then Return Path
-        Dim x As String = e(0) & PathSeparator & e(1) & "\...\" & e(e.Length - 1)
-        Return x
+        Return e(0) & PathSeparator & e(1) & "\...\" & e(e.Length - 1)
     End Function
 
     Function AsDiskUnits(ByVal Bytes As Long, ByVal Units As DiskUnits, Optional ByVal RoundTo As Integer = 1)
@@ -177,7 +176,6 @@ Public Module mdlFilesystem
 
     Function CreateValidFilename(ByVal Path As String, Optional ByVal ReplaceChar As Char = "_"c)
         'Make a given path valid to use as a filename
-        Dim r As String = ""
         ' Splitting on the separator leaves backslashes in place, and only the characters below
         ' are replaced inside each segment.
         Dim Seg() As String = Split(Path, PathSeparator)
@@ -200,8 +198,7 @@ Public Module mdlFilesystem
             End If
             Seg(i) = ThisSeg
         Next i
-        r = Join(Seg, PathSeparator)
-        Return r
+        Return Join(Seg, PathSeparator)
     End Function
 
 End Module
